@@ -31,6 +31,7 @@ Public Class frmMain
 
 End Class
 
+<StructLayout(LayoutKind.Sequential)> _
 Public Class ProcessInfo
 
     ''' <summary>

@@ -9,6 +9,7 @@ Public Class AnswerTests
     Private Shared Function Answer(key As String) As String
         Dim info As New ProcessStartInfo("timeout", "60 mono " & Path.Combine(Root, "src/bin/Debug/net48/AlsaRia.exe"))
         info.RedirectStandardOutput = True
+        info.Environment("LD_LIBRARY_PATH") = Path.Combine(Root, "stubs")
         Using program = Process.Start(info)
             Process.Start("timeout", "60 xdotool search --sync --onlyvisible --name AppToDate key " & key).WaitForExit()
             Dim printed = program.StandardOutput.ReadToEnd()
@@ -21,6 +22,11 @@ Public Class AnswerTests
     <Fact>
     Public Sub NoEndsTheProgramAndStartsNothing()
         Assert.Equal("", Answer("Escape"))
+    End Sub
+
+    <Fact>
+    Public Sub YesAsksTheDeviceToStartTheDownloadAndEnds()
+        Assert.Equal("CreateProcess \Windows\iexplore.exe http://downloads.example/apptodate/apptodate.cab" & vbLf, Answer("Return"))
     End Sub
 
 End Class
